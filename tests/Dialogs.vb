@@ -1,24 +1,23 @@
-Imports System.Reflection
+Imports System.IO, System.Reflection
 
 ' Answers, in turn, the modal dialogs that a click on a form brings up, and keeps the text of
-' each message box, which it closes. It reaches into the private fields of Mono's dialogs, as a
-' person would type a name and press the button.
+' each message box, which it closes, as it closes a dialog that has no answer left. It reaches
+' into the private fields of Mono's dialogs, as a person would type a name and press the button.
 Friend Class Dialogs
     Implements IDisposable
 
     Friend ReadOnly Messages As New List(Of String)
-    Private ReadOnly Answers As New Queue(Of Action)
+    Friend ReadOnly Answers As New Queue(Of Action)
     Private WithEvents Ticker As New Timer With {.Interval = 50}
 
-    Friend Sub New(ByVal ParamArray Answers() As Action)
-        For Each Answer As Action In Answers
-            Me.Answers.Enqueue(Answer)
-        Next
+    Friend Sub New()
         Ticker.Start()
     End Sub
 
-    ' Types the paths into an open or save dialog and presses its button.
+    ' Types the paths into an open or save dialog and presses its button. The dialog opens in an
+    ' empty folder: Mono's may hang when it is closed while it still lists the JPEG files of a folder.
     Friend Shared Function ChooseFiles(ByVal Dialog As FileDialog, ByVal ParamArray Paths() As String) As Action
+        Dialog.InitialDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "steganpeg-tests")).FullName
         Return Sub()
                    Field(Dialog, "fileNameComboBox").Text = String.Join(" ", Paths.Select(Function(p) """" & p & """"))
                    Field(Dialog, "openSaveButton").PerformClick()
@@ -45,6 +44,8 @@ Friend Class Dialogs
                 Dialog.Close()
             ElseIf Answers.Count > 0 Then
                 Answers.Dequeue()()
+            Else
+                Dialog.Close()
             End If
         Next
     End Sub

@@ -6,7 +6,8 @@ Public Class Form1Tests
     Implements IDisposable
 
     Private ReadOnly Folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-    Private ReadOnly Form As New Form1()
+    Private Form As Form1
+    Private Dialogs As Dialogs
     Private ReadOnly Cover As String = Path.Combine(Folder, "cover.jpg")
 
     Public Sub New()
@@ -20,11 +21,19 @@ Public Class Form1Tests
             Next
             Picture.Save(Cover, ImageFormat.Jpeg)
         End Using
+    End Sub
+
+    ' Shows Form1 on the test's own thread, where its dialogs' message loops and the timer of
+    ' Dialogs run; xunit may build the class on another.
+    Private Sub Open()
+        Form = New Form1()
         Form.Show()
+        Dialogs = New Dialogs()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Form.Close()
+        Dialogs.Dispose()
         Directory.Delete(Folder, True)
     End Sub
 
@@ -46,17 +55,19 @@ Public Class Form1Tests
     Private Function Embed(ByVal Password As String, ByVal ParamArray Files() As String) As String
         Dim Saved As String = Path.Combine(Folder, "stegged.jpg")
         Go(False, Password, Cover)
-        Using Answers As New Dialogs(Dialogs.ChooseFiles(Form.EmbDialog, Files), Dialogs.ChooseFiles(Form.SaveImageDialog, Saved))
-            Form.Button4.PerformClick()
-            Form.Button7.PerformClick()
-            Assert.Equal({"Image saved successfully!"}, Answers.Messages)
-        End Using
+        Dialogs.Answers.Enqueue(Dialogs.ChooseFiles(Form.EmbDialog, Files))
+        Dialogs.Answers.Enqueue(Dialogs.ChooseFiles(Form.SaveImageDialog, Saved))
+        Form.Button4.PerformClick()
+        Form.Button7.PerformClick()
+        Assert.Equal({"Image saved successfully!"}, Dialogs.Messages)
+        Dialogs.Messages.Clear()
         Form.Button2.PerformClick()
         Return Saved
     End Function
 
     <Fact>
     Public Sub ReadFiles_ChangesThePasswordPrompt()
+        Open()
         Form.RadioButton2.Checked = True
         Assert.Equal("Enter a password to decrypt the files in the image:", Form.Label2.Text)
         Form.RadioButton1.Checked = True
@@ -65,17 +76,17 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Go_WithoutPasswordOrImage_StaysOnTheFirstPanel()
-        Using Answers As New Dialogs()
-            Go(False, " ", "")
-            Go(False, "secret", "")
-            Assert.Equal({"Kindly enter a password to continue...", "Kindly specify an image to continue..."}, Answers.Messages)
-        End Using
+        Open()
+        Go(False, " ", "")
+        Go(False, "secret", "")
+        Assert.Equal({"Kindly enter a password to continue...", "Kindly specify an image to continue..."}, Dialogs.Messages)
         Assert.True(Form.Panel1.Visible)
         Assert.Equal("Go!", Form.Button2.Text)
     End Sub
 
     <Fact>
     Public Sub Back_ReturnsToTheFirstPanel()
+        Open()
         Go(False, "secret", Cover)
         Assert.True(Form.MainWorker.Visible)
         Assert.True(Form.Button4.Visible)
@@ -88,6 +99,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub EmbeddedFiles_AreReadBackFromTheSavedImage()
+        Open()
         Dim Files() As String = {MakeFile("notes.txt", 700), MakeFile("data.bin", 1500)}
         Dim Saved As String = Embed("secret", Files)
         Go(True, "secret", Saved)
@@ -97,10 +109,9 @@ Public Class Form1Tests
             Item.Selected = True
         Next
         Form.OutputBrowser.SelectedPath = Extracted
-        Using Answers As New Dialogs(Dialogs.ChooseFolder(Form.OutputBrowser))
-            Form.Button7.PerformClick()
-            Assert.Equal({"Selected files extracted successfully..."}, Answers.Messages)
-        End Using
+        Dialogs.Answers.Enqueue(Dialogs.ChooseFolder(Form.OutputBrowser))
+        Form.Button7.PerformClick()
+        Assert.Equal({"Selected files extracted successfully..."}, Dialogs.Messages)
         For Each f As String In Files
             Assert.Equal(File.ReadAllBytes(f), File.ReadAllBytes(Path.Combine(Extracted, Path.GetFileName(f))))
         Next
@@ -108,25 +119,24 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub WrongPasswordOrPlainImage_IsNotRead()
+        Open()
         Dim Saved As String = Embed("secret", MakeFile("notes.txt", 700))
-        Using Answers As New Dialogs()
-            Go(True, "Secret", Saved)
-            Form.Button2.PerformClick()
-            Go(True, "secret", Cover)
-            Assert.Equal(Enumerable.Repeat("Password is not correct or it is not a stegged image...", 2), Answers.Messages)
-        End Using
+        Go(True, "Secret", Saved)
+        Form.Button2.PerformClick()
+        Go(True, "secret", Cover)
+        Assert.Equal(Enumerable.Repeat("Password is not correct or it is not a stegged image...", 2), Dialogs.Messages)
         Assert.Equal(0, Form.ListView1.Items.Count)
     End Sub
 
     <Fact>
     Public Sub FileTooLarge_IsDropped_AndRemoveFileFreesItsRoom()
+        Open()
         Dim Small As String = MakeFile("notes.txt", 700)
         Dim Large As String = MakeFile("large.bin", 60000)
         Go(False, "secret", Cover)
-        Using Answers As New Dialogs(Dialogs.ChooseFiles(Form.EmbDialog, Small, Large))
-            Form.Button4.PerformClick()
-            Assert.Equal({"Unable to add " & Large & vbCrLf & "Image capacity exceeded!"}, Answers.Messages)
-        End Using
+        Dialogs.Answers.Enqueue(Dialogs.ChooseFiles(Form.EmbDialog, Small, Large))
+        Form.Button4.PerformClick()
+        Assert.Equal({"Unable to add " & Large & vbCrLf & "Image capacity exceeded!"}, Dialogs.Messages)
         Assert.Equal({"notes.txt"}, Form.ListView1.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
         Dim Used As Integer = Form.ProgressBar1.Value
         Assert.InRange(Used, 700 * 8, Form.ProgressBar1.Maximum)
