@@ -85,6 +85,19 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub MadeBy_ShowsTheAboutBox_AndOkClosesIt()
+        Open()
+        Dim About As AboutForm = Nothing
+        Dialogs.Answers.Enqueue(Sub()
+                                    About = Application.OpenForms.OfType(Of AboutForm)().Single()
+                                    About.OKButton.PerformClick()
+                                End Sub)
+        Form.Button5.PerformClick()
+        Assert.Equal({"SteganPEG", "Version 1.0.0.0"}, {About.LabelTitle.Text, About.LabelVersion.Text})
+        Assert.Equal(DialogResult.OK, About.DialogResult)
+    End Sub
+
+    <Fact>
     Public Sub Back_ReturnsToTheFirstPanel()
         Open()
         Go(False, "secret", Cover)
