@@ -6,8 +6,8 @@ Public Class Form1Tests
     Implements IDisposable
 
     Private ReadOnly Folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-    Private Form As Form1
-    Private Dialogs As Dialogs
+    Private ReadOnly Form As New Form1()
+    Private ReadOnly Dialogs As New Dialogs()
     Private ReadOnly Cover As String = Path.Combine(Folder, "cover.jpg")
 
     Public Sub New()
@@ -21,14 +21,7 @@ Public Class Form1Tests
             Next
             Picture.Save(Cover, ImageFormat.Jpeg)
         End Using
-    End Sub
-
-    ' Shows Form1 on the test's own thread, where its dialogs' message loops and the timer of
-    ' Dialogs run; xunit may build the class on another.
-    Private Sub Open()
-        Form = New Form1()
         Form.Show()
-        Dialogs = New Dialogs()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -40,8 +33,9 @@ Public Class Form1Tests
     Private Function MakeFile(ByVal Name As String, ByVal Size As Integer) As String
         Dim Data(Size - 1) As Byte
         Call New Random(Size).NextBytes(Data)
-        File.WriteAllBytes(Path.Combine(Folder, Name), Data)
-        Return Path.Combine(Folder, Name)
+        Dim FilePath As String = Path.Combine(Folder, Name)
+        File.WriteAllBytes(FilePath, Data)
+        Return FilePath
     End Function
 
     Private Sub Go(ByVal Read As Boolean, ByVal Password As String, ByVal Image As String)
@@ -67,7 +61,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ReadFiles_ChangesThePasswordPrompt()
-        Open()
         Form.RadioButton2.Checked = True
         Assert.Equal("Enter a password to decrypt the files in the image:", Form.Label2.Text)
         Form.RadioButton1.Checked = True
@@ -76,7 +69,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Go_WithoutPasswordOrImage_StaysOnTheFirstPanel()
-        Open()
         Go(False, " ", "")
         Go(False, "secret", "")
         Assert.Equal({"Kindly enter a password to continue...", "Kindly specify an image to continue..."}, Dialogs.Messages)
@@ -86,7 +78,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub MadeBy_ShowsTheAboutBox_AndOkClosesIt()
-        Open()
         Dim About As AboutForm = Nothing
         Dialogs.Answers.Enqueue(Sub()
                                     About = Application.OpenForms.OfType(Of AboutForm)().Single()
@@ -99,7 +90,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Back_ReturnsToTheFirstPanel()
-        Open()
         Go(False, "secret", Cover)
         Assert.True(Form.MainWorker.Visible)
         Assert.True(Form.Button4.Visible)
@@ -112,7 +102,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub EmbeddedFiles_AreReadBackFromTheSavedImage()
-        Open()
         Dim Files() As String = {MakeFile("notes.txt", 700), MakeFile("data.bin", 1500)}
         Dim Saved As String = Embed("secret", Files)
         Go(True, "secret", Saved)
@@ -132,7 +121,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub WrongPasswordOrPlainImage_IsNotRead()
-        Open()
         Dim Saved As String = Embed("secret", MakeFile("notes.txt", 700))
         Go(True, "Secret", Saved)
         Form.Button2.PerformClick()
@@ -143,7 +131,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub FileTooLarge_IsDropped_AndRemoveFileFreesItsRoom()
-        Open()
         Dim Small As String = MakeFile("notes.txt", 700)
         Dim Large As String = MakeFile("large.bin", 60000)
         Go(False, "secret", Cover)
