@@ -69,7 +69,10 @@ Public Class Form1
             Password = TextBox1.Text.Trim
             Panel1.Visible = False
             MainWorker.Visible = True
-            PictureBox1.Image = Image.FromFile(TextBox2.Text)
+            If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
+            Using SourceImage As Image = Image.FromFile(TextBox2.Text)
+                PictureBox1.Image = New Bitmap(SourceImage)
+            End Using
             ListView1.Items.Clear()
             IconList.Images.Clear()
             Files.Clear()
@@ -103,7 +106,12 @@ Public Class Form1
                         MemStream.Position = 0
                         Decompressor = New GZipStream(MemStream, CompressionMode.Decompress)
                         ReDim dummy(0 To FileLen - 1)
-                        Decompressor.Read(dummy, 0, dummy.Length)
+                        Dim nRead As Integer = 0
+                        Do While nRead < dummy.Length
+                            Dim nPart As Integer = Decompressor.Read(dummy, nRead, dummy.Length - nRead)
+                            If nPart = 0 Then Exit Do
+                            nRead += nPart
+                        Loop
                         Button7.Visible = True
                         Button4.Visible = False
                         Button6.Visible = False
@@ -181,25 +189,25 @@ Public Class Form1
         Dim f As String
         For Each f In Files
             Dim FileName As String = Path.GetFileName(f)
-            Dim InFile As New FileStream(f, FileMode.Open, FileAccess.Read)
-            Dim FileLen As Integer = InFile.Length
-            Dim FileData(0 To FileLen - 1) As Byte
-            DataCollection.Add(FileName.Length)
-            For i As Integer = 0 To FileName.Length - 1
-                DataCollection.Add(Asc(FileName.Chars(i)))
-            Next
-            InFile.Read(FileData, 0, FileLen)
-            Dim b1, b2, b3, b4 As Byte
-            b1 = (FileLen And &HFF000000) >> 24
-            b2 = (FileLen And &HFF0000) >> 16
-            b3 = (FileLen And &HFF00) >> 8
-            b4 = FileLen And &HFF
-            DataCollection.Add(b1)
-            DataCollection.Add(b2)
-            DataCollection.Add(b3)
-            DataCollection.Add(b4)
-            DataCollection.AddRange(FileData)
-            InFile.Close()
+            Using InFile As New FileStream(f, FileMode.Open, FileAccess.Read)
+                Dim FileLen As Integer = InFile.Length
+                Dim FileData(0 To FileLen - 1) As Byte
+                DataCollection.Add(FileName.Length)
+                For i As Integer = 0 To FileName.Length - 1
+                    DataCollection.Add(Asc(FileName.Chars(i)))
+                Next
+                InFile.Read(FileData, 0, FileLen)
+                Dim b1, b2, b3, b4 As Byte
+                b1 = (FileLen And &HFF000000) >> 24
+                b2 = (FileLen And &HFF0000) >> 16
+                b3 = (FileLen And &HFF00) >> 8
+                b4 = FileLen And &HFF
+                DataCollection.Add(b1)
+                DataCollection.Add(b2)
+                DataCollection.Add(b3)
+                DataCollection.Add(b4)
+                DataCollection.AddRange(FileData)
+            End Using
         Next
         Dim dummy(0 To DataCollection.Count - 1) As Byte
         DataCollection.CopyTo(dummy)
@@ -222,7 +230,10 @@ Public Class Form1
         ProgressBar1.Maximum = JPGProcessor.JpegFile.TotalMax
         ProgressBar1.Value = JPGProcessor.JpegFile.Modified
         Dim tempJpeg As New FileStream(Path.GetDirectoryName(TextBox2.Text) & "\temp.jpg", FileMode.Open)
-        PictureBox1.Image = New Bitmap(tempJpeg)
+        If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
+        Using TempImage As New Bitmap(tempJpeg)
+            PictureBox1.Image = New Bitmap(TempImage)
+        End Using
         tempJpeg.Close()
     End Sub
 
