@@ -178,9 +178,8 @@ Public Class Form1
         Dim shinfo As SHFILEINFO
         shinfo.szDisplayName = New String(vbNullChar, 260)
         shinfo.szTypeName = New String(vbNullChar, 80)
-        Dim nRes As IntPtr = SHGetFileInfo(s, 0, shinfo, Marshal.SizeOf(shinfo), SHGFI_ICON Or SHGFI_LARGEICON Or SHGFI_USEFILEATTRIBUTES)
-        Dim ico As Icon = Icon.FromHandle(shinfo.hIcon)
-        Return ico
+        SHGetFileInfo(s, 0, shinfo, Marshal.SizeOf(shinfo), SHGFI_ICON Or SHGFI_LARGEICON Or SHGFI_USEFILEATTRIBUTES)
+        Return Icon.FromHandle(shinfo.hIcon)
     End Function
 
     Private Sub UpdateImage()
