@@ -91,24 +91,24 @@ Public Class Form1
                 Button7.Text = "Save Selected..."
                 Button7.Visible = False
                 ListView1.MultiSelect = True
-                Dim dummy() As Byte = New Byte(0) {}
-                Dim DecFile As New JpegFile(TextBox2.Text, dummy, TextBox1.Text, "")
+                Dim Payload() As Byte = New Byte(0) {}
+                Dim DecFile As New JpegFile(TextBox2.Text, Payload, TextBox1.Text, "")
                 If JpegFile.DecPassValid = True Then
                     Dim MemStream As MemoryStream
                     Dim Decompressor As GZipStream
                     Dim FileLen As Integer
                     Dim FileSizeBytes(3) As Byte
                     Try
-                        MemStream = New MemoryStream(dummy)
+                        MemStream = New MemoryStream(Payload)
                         MemStream.Position = MemStream.Length - 4
                         MemStream.Read(FileSizeBytes, 0, 4)
                         FileLen = BitConverter.ToInt32(FileSizeBytes, 0)
                         MemStream.Position = 0
                         Decompressor = New GZipStream(MemStream, CompressionMode.Decompress)
-                        ReDim dummy(0 To FileLen - 1)
+                        ReDim Payload(0 To FileLen - 1)
                         Dim nRead As Integer = 0
-                        Do While nRead < dummy.Length
-                            Dim nPart As Integer = Decompressor.Read(dummy, nRead, dummy.Length - nRead)
+                        Do While nRead < Payload.Length
+                            Dim nPart As Integer = Decompressor.Read(Payload, nRead, Payload.Length - nRead)
                             If nPart = 0 Then Exit Do
                             nRead += nPart
                         Loop
@@ -117,15 +117,15 @@ Public Class Form1
                         Button6.Visible = False
                         Label5.Visible = False
                         ProgressBar1.Visible = False
-                        Dim nImgFiles As Integer = dummy(0)
+                        Dim nImgFiles As Integer = Payload(0)
                         Dim index As Integer = 1
                         For i As Integer = 1 To nImgFiles
                             Dim nCount As Integer
-                            nCount = dummy(index)
+                            nCount = Payload(index)
                             index += 1
                             Dim FileName As String = ""
                             For j As Integer = 1 To nCount
-                                FileName &= Chr(dummy(index))
+                                FileName &= Chr(Payload(index))
                                 index += 1
                             Next
                             IconList.Images.Add(GetIcon("." & Path.GetExtension(FileName)))
@@ -133,10 +133,10 @@ Public Class Form1
                             nIndex += 1
                             Dim RecordLen As Integer = 0
                             For j As Integer = 0 To 3
-                                RecordLen = (RecordLen << 8) + dummy(index)
+                                RecordLen = (RecordLen << 8) + Payload(index)
                                 index += 1
                             Next
-                            Dim wFile As New MemoryStream(dummy, index, RecordLen)
+                            Dim wFile As New MemoryStream(Payload, index, RecordLen)
                             index += RecordLen
                             WriteFiles.Add(wFile)
                         Next
@@ -208,11 +208,11 @@ Public Class Form1
                 DataCollection.AddRange(FileData)
             End Using
         Next
-        Dim dummy(0 To DataCollection.Count - 1) As Byte
-        DataCollection.CopyTo(dummy)
+        Dim Payload(0 To DataCollection.Count - 1) As Byte
+        DataCollection.CopyTo(Payload)
         Dim CompStream As New MemoryStream
         Dim Compressor As New GZipStream(CompStream, CompressionMode.Compress, True)
-        Compressor.Write(dummy, 0, dummy.Length)
+        Compressor.Write(Payload, 0, Payload.Length)
         Compressor.Close()
         Dim Compressed(0 To CompStream.Length - 1) As Byte
         CompStream.Position = 0
